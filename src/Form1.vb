@@ -17,6 +17,8 @@ Public Class Form1
         ' Body is time of day, a colon, then the text, e.g. "14:05:09.1234567:Mensagem 1".
         Dim mensagem As String = Now.TimeOfDay.ToString & ":" & txtMsg.Text
 
+        'liberando a fila aberta no envio anterior
+        If mQ IsNot Nothing Then mQ.Dispose()
         If MessageQueue.Exists(".\Private$\Mac") Then
             mQ = New MessageQueue(".\Private$\Mac")
         Else
@@ -42,17 +44,19 @@ Public Class Form1
             'fique travado esperando mensagem indefinidamente !
             mes = mQ.Receive(New TimeSpan(0, 0, 3))
 
-            'criando um objeto BinaryReader, obtendo o conteúdo da mensagem
-            br = New BinaryReader(mes.BodyStream)
+            'o texto foi enviado como String pelo formatador XML padrão
+            mes.Formatter = New XmlMessageFormatter(New Type() {GetType(String)})
 
             'lendo todo o conteúdo da mensagem
             Dim s As String
-            s = New String(br.ReadChars(CInt(mes.BodyStream.Length)))
+            s = CStr(mes.Body)
 
             'jogando na tela o conteúdo da mensagem
             lstMSMQ.Items.Add("RE::> " & s)
-        Catch
+        Catch ex As MessageQueueException When ex.MessageQueueErrorCode = MessageQueueErrorCode.IOTimeout
             lstMSMQ.Items.Add("Não há mensagens recebidas.")
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Erro")
         End Try
 
     End Sub
@@ -87,9 +91,10 @@ Public Class Form1
                 Next
 
             Next
-            TreeView1.EndUpdate()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Erro")
+        Finally
+            TreeView1.EndUpdate()
         End Try
     End Sub
 

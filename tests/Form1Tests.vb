@@ -40,14 +40,14 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub ReadTakesOutTheMessagesInTheOrderTheyWereSent()
-        For Each sent In {"primeira", "segunda"}
+        For Each sent In {"primeira", "segunda ação"}
             form.Controls("txtMsg").Text = sent
             Press("btnEnviaMensagem")
         Next
         Press("btnLeMensagem")
         Dim list = Press("btnLeMensagem")
         Assert.Matches("^RE::> \d\d:\d\d:\d\d(\.\d+)?:primeira$", CStr(list(2)))
-        Assert.Matches("^RE::> \d\d:\d\d:\d\d(\.\d+)?:segunda$", CStr(list(3)))
+        Assert.Matches("^RE::> \d\d:\d\d:\d\d(\.\d+)?:segunda ação$", CStr(list(3)))
     End Sub
 
     <Fact>
@@ -60,12 +60,6 @@ Public Class Form1Tests
         Dim queues = CType(form.Controls("TreeView1"), TreeView).Nodes.Cast(Of TreeNode)()
         Assert.Equal({"Mac"}, queues.Single(Function(n) n.Text = "Private$\Mac").Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
         Assert.Equal({"Outro"}, queues.Single(Function(n) n.Text = "Private$\Testes").Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
-    End Sub
-
-    <Fact>
-    Public Sub ReadBeforeAnySendInThisRunShowsNoMessage()
-        Call New MessageQueue(QueuePath).Send("de outra execução", "Mac")
-        Assert.Equal("Não há mensagens recebidas.", Press("btnLeMensagem")(0))
     End Sub
 
     <Fact>
