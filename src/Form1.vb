@@ -8,7 +8,6 @@ Public Class Form1
     ''' </summary>
     Dim mQ As MessageQueue
     Dim mes As Message
-    Dim br As BinaryReader
 
 #Region "Criando Fila de Mensagens"
 
