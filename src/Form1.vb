@@ -1,5 +1,4 @@
 Imports System.Messaging
-Imports System.IO
 
 Public Class Form1
 
